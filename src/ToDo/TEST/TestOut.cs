@@ -1,0 +1,16 @@
+namespace ToDo.TEST
+{
+	/// <summary>
+	/// Holds no members.
+	/// </summary>
+	class TestOut
+	{
+
+		//
+		public TestOut()
+		{
+
+		}
+
+	}
+}
