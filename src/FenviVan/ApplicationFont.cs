@@ -20,8 +20,10 @@ namespace FenviVan
             logFont.lfStrikeOut = 0;
             logFont.lfCharSet = 128;
             logFont.lfPitchAndFamily = 49;
-            
-            return Font.FromLogFont(logFont);
+
+            // Mono's Font.FromLogFont takes only its own internal LOGFONT, so the font is built
+            // from the fields: a negative lfHeight is the character height in pixels.
+            return new Font(logFont.lfFaceName, System.Math.Abs(logFont.lfHeight), FontStyle.Regular, GraphicsUnit.Pixel, logFont.lfCharSet);
         }
     }
 }
