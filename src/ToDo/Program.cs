@@ -2,6 +2,7 @@ using System;
 using System.Windows.Forms;
 
 using ToDo.Com;
+using ToDoMain = Todo.MainForm;
 
 namespace ToDo
 {

@@ -1,0 +1,22 @@
+using System.Windows.Forms;
+
+namespace Todo
+{
+	/// <summary>
+	/// An all but transparent window laid over the strip, so that a click anywhere on it arrives
+	/// (the strip's own white is its TransparencyKey). MainForm gives it the strip's bounds and
+	/// handles its MouseClick.
+	/// </summary>
+	public class OverForm : Form
+	{
+		public OverForm(MainForm mainForm)
+		{
+			Owner = mainForm;
+			FormBorderStyle = FormBorderStyle.None;
+			ShowInTaskbar = false;
+			TopMost = true;
+			StartPosition = FormStartPosition.Manual;
+			Opacity = 0.01;
+		}
+	}
+}
