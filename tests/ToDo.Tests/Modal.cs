@@ -39,9 +39,10 @@ namespace ToDo.Tests
         {
             return form =>
             {
-                var button = Descendants(form).OfType<Button>().FirstOrDefault(b => b.DialogResult == result);
-                if (button != null) button.PerformClick();
-                else form.DialogResult = result;     // a message box
+                // Mono's message box answers through its private OkClick, YesClick, ... handlers.
+                var click = form.GetType().GetMethod((result == DialogResult.OK ? "Ok" : result.ToString()) + "Click", BindingFlags.Instance | BindingFlags.NonPublic);
+                if (click != null) click.Invoke(form, new object[] { null, EventArgs.Empty });
+                else Descendants(form).OfType<Button>().First(b => b.DialogResult == result).PerformClick();
             };
         }
 
