@@ -72,8 +72,8 @@ Public Class FormToDo
             FormPointSave()
         End If
         ' Cancelling turns every close into a hide, so the form and tray icon stay alive and
-        ' double-clicking the icon can show it again.
-        e.Cancel = True
+        ' double-clicking the icon can show it again; 終了 takes the icon away first and so ends.
+        e.Cancel = NotifyIcon1.Visible
         Me.Visible = False
     End Sub
 
