@@ -62,7 +62,8 @@ namespace ToDo.Tests
 
         public static object Call(object target, string name, params object[] args)
         {
-            return target.GetType().GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(target, args);
+            var types = args.Select(a => a.GetType()).ToArray();
+            return target.GetType().GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic, null, types, null).Invoke(target, args);
         }
 
         public void Dispose()
