@@ -4,7 +4,6 @@ namespace MvcApplication1.Controllers
     using System.Web;
     using System.Web.Mvc;
     using System.Web.Security;
-    using ToDo.Models;
 
     /// <summary>
     /// ASP.NET FormsAuthentication wrapper

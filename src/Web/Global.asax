@@ -1,0 +1,1 @@
+<%@ Application Inherits="ToDo.MvcApplication" Language="C#" %>
