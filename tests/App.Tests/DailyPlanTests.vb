@@ -135,6 +135,9 @@ Public Class DailyPlanTests
     <Fact>
     Public Sub ResizingBelowTheMinimumSnapsBackAndControlsFollow()
         Dim form = Start()
+        For Each control As Control In form.Controls
+            Assert.True(form.ClientRectangle.Contains(control.Bounds), control.Name)
+        Next
         form.Size = New Size(200, 100)
         Assert.Equal(New Size(300, 253), form.Size)
         form.Size = New Size(500, 400)
