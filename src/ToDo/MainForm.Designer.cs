@@ -105,6 +105,7 @@ partial class MainForm : System.Windows.Forms.Form
 		this.TransparencyKey = System.Drawing.Color.White;
 		this.FormClosed += new System.Windows.Forms.FormClosedEventHandler(this.MainForm_FormClosed);
 		this.Load += new System.EventHandler(this.MainForm_Load);
+		this.Shown += new System.EventHandler(this.MainForm_Shown);
 		this.Paint += new System.Windows.Forms.PaintEventHandler(this.MainForm_Paint);
 		this.contextMenuStrip.ResumeLayout(false);
 		this.ResumeLayout(false);

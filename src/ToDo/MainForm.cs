@@ -77,13 +77,6 @@ namespace Todo
 			// システムイベントの追加
 			SystemEvents.DisplaySettingsChanged += new EventHandler(SystemEvents_DisplaySettingChanged);
 			SystemEvents.UserPreferenceChanged += new UserPreferenceChangedEventHandler(SystemEvents_UserPreferenceChanged);
-			
-			// タスクトレイアイコンの設定
-			notifyIcon = new System.Windows.Forms.NotifyIcon();
-			notifyIcon.Icon = Icon ;
-			notifyIcon.Visible = true ;
-			notifyIcon.Text = "TODO電光掲示板";
-			notifyIcon.ContextMenuStrip = contextMenuStrip;
 		}
 		#endregion
 //----------------------------------------------------------------------------------
@@ -93,16 +86,26 @@ namespace Todo
 			// トドーの読み込み
 			TodoData.Load();
 			
+			// タスクトレイアイコンの設定
+			// Made only once the data has loaded: an unreadable file ends the program first.
+			notifyIcon = new System.Windows.Forms.NotifyIcon();
+			notifyIcon.Icon = Icon ;
+			notifyIcon.Visible = true ;
+			notifyIcon.Text = "TODO電光掲示板";
+			notifyIcon.ContextMenuStrip = contextMenuStrip;
+			
 			// ウインドウ表示設定
 			SetWindowPosition();
-			// The overlay is shown after SetWindowPosition, so it appears already sized and
-			// placed.
-			overForm.Show();
 			
 			// ディスプレイ初期化
 			DispStart();
 		}		
 		
+		// The overlay is shown once the strip itself is shown, so that it lies above the strip.
+		void MainForm_Shown(object sender, System.EventArgs e)
+		{
+			overForm.Show();
+		}
 		#endregion
 //----------------------------------------------------------------------------------
 		#region 終了処理

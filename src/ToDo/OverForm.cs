@@ -1,3 +1,4 @@
+using System;
 using System.Windows.Forms;
 
 namespace Todo
@@ -17,6 +18,14 @@ namespace Todo
 			TopMost = true;
 			StartPosition = FormStartPosition.Manual;
 			Opacity = 0.01;
+		}
+
+		// A window manager frames the overlay anew each time it is shown and copies the opacity to
+		// that frame only when it changes; it activates the overlay once the frame is there.
+		protected override void OnActivated(EventArgs e)
+		{
+			base.OnActivated(e);
+			Opacity = Opacity;
 		}
 	}
 }

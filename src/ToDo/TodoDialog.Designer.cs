@@ -230,9 +230,11 @@ namespace Todo
 		/// </summary>
 		private void closeButton_Click( object sender, EventArgs e )
 		{
-			if (!this.UpdateRecord(true))
+			// The dialog closes only here: a DialogResult on the button would close it before the
+			// record is checked.
+			if (this.UpdateRecord(true))
 			{
-				this.DialogResult = DialogResult.None;
+				this.DialogResult = DialogResult.Cancel;
 			}
 		}
 		#endregion
@@ -493,7 +495,6 @@ namespace Todo
 			// 
 			// closeButton
 			// 
-			this.closeButton.DialogResult = DialogResult.Cancel;
 			this.closeButton.Location = new System.Drawing.Point( 250, 242 );
 			this.closeButton.Margin = new Padding( 4 );
 			this.closeButton.Name = "closeButton";

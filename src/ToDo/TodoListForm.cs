@@ -184,7 +184,7 @@ namespace Todo
 				if (todoRec != null)
 				{
 					Point origin = new Point(e.DrawRect.X, e.Offset.Y + row * scrollWnd.DataUnitHeight);
-					DrawRow(e.Graphics, rowFields, origin, todoRec, row == scrollWnd.SelectedRowIndex);
+					DrawRow(e.Graphics, rowFields, origin, todoRec, todoRec == scrollWnd.SelectedRowRecord);
 				}
 			}
 		}

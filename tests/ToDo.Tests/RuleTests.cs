@@ -104,6 +104,58 @@ namespace ToDo.Tests
         }
 
         [Fact]
+        public void ListScreenHighlightsTheSelectedTodoAfterPagingPastTheEnd()
+        {
+            using (var list = List(Enumerable.Range(1, 25).Select(n => "予定" + n).ToArray()))
+            {
+                var scrollWnd = list.Controls.OfType<ScrollWnd>().Single();
+                for (int i = 0; i < 2; i++) Modal.Call(scrollWnd, "OnPreviewKeyDown", new PreviewKeyDownEventArgs(Keys.PageDown));
+                Strip.Pump();
+                int row = Enumerable.Range(0, 25).First(r => scrollWnd.GetRowRecord(r) == scrollWnd.SelectedRowRecord);
+                var rect = scrollWnd.RectangleToScreen(scrollWnd.GetDrawRectangle(new RectangleF(0, row, 1, 1)));
+                using (var shot = new Bitmap(rect.Width, rect.Height))
+                {
+                    using (var g = Graphics.FromImage(shot)) g.CopyFromScreen(rect.Location, Point.Empty, rect.Size);
+                    int lit = 0;
+                    for (int x = 0; x < rect.Width; x++) if (shot.GetPixel(x, rect.Height / 2).ToArgb() == SystemColors.Highlight.ToArgb()) lit++;
+                    Assert.True(lit > rect.Width / 2, "the selected row is not highlighted");
+                }
+            }
+        }
+
+        [Fact]
+        public void DialogCloseStaysOpenWhenTheNoteIsRefusedOrTheSaveCancelled()
+        {
+            using (var list = List("一"))
+            using (var dialog = new TodoDialog(1, list))
+            {
+                var note = Modal.Field<TextBox>(dialog, "todoNoteTextBox");
+                var close = Modal.Field<Button>(dialog, "closeButton");
+                int closings = 0;
+                var seen = new List<string>();     // closings so far : すること
+                dialog.FormClosed += (s, e) => closings++;
+                using (var modal = new Modal(Modal.Press(DialogResult.OK), Modal.Press(DialogResult.Cancel)))
+                {
+                    dialog.Shown += (s, e) => dialog.BeginInvoke((Action)(() =>
+                    {
+                        note.Text = "";
+                        close.PerformClick();                   // refused: するべき内容が入力されていません
+                        seen.Add(closings + ":" + note.Text);
+                        note.Text = "一を直す";
+                        close.PerformClick();                   // このTodoを保存しますか？ キャンセル
+                        seen.Add(closings + ":" + note.Text);
+                        note.Text = "一";
+                        close.PerformClick();                   // unchanged: closes
+                    }));
+                    Assert.Equal(DialogResult.Cancel, dialog.ShowDialog(list));
+                    Assert.Equal(2, modal.Messages.Count);
+                }
+                Assert.Equal(new[] { "0:", "0:一を直す" }, seen);
+                Assert.Equal("一", TodoData.TodoRecList.Single().todoNote);
+            }
+        }
+
+        [Fact]
         public void DialogRefusesAnEmptyNoteAndAsksOnlyForAChangedRecord()
         {
             using (var list = List("一", "二"))
