@@ -30,7 +30,7 @@ namespace Todo
 //----------------------------------------------------------------------------------
 		#region ■■メンバー変数宣言■■
 		private const int CHAR_HEIGHT = 14;		// 文字高さ
-		private const int CHAR_SPACE = -2;		// 文字間隔
+		private const int CHAR_SPACE = 1;		// 文字間隔
 		private const int DISP_HEIGHT = 42;		// 表示高さ
 		
 		private Bitmap charCanvas;			// 文字キャンバス
@@ -246,7 +246,7 @@ namespace Todo
 
 			// 文字のサイズ取得
 			SizeF cl = gc.MeasureString( chr,  font, charCanvas.Size );
-			// A spacing of -2 source pixels narrows each character by 6 screen pixels after
+			// A spacing of 1 source pixel widens each character by 3 screen pixels after
 			// scaling.
 			cl.Width += CHAR_SPACE;		// 文字間隔の調整
 

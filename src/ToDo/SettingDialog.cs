@@ -169,7 +169,6 @@ namespace Todo {
 			this.shortTimeNumericUpDown.Name = "shortTimeNumericUpDown";
 			this.shortTimeNumericUpDown.Size = new System.Drawing.Size(48, 22);
 			this.shortTimeNumericUpDown.TabIndex = 11;
-			this.shortTimeNumericUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right;
 			this.shortTimeNumericUpDown.Value = new decimal(new int[] {
             100,
             0,
@@ -195,7 +194,6 @@ namespace Todo {
 			this.longTimeNumericUpDown.Name = "longTimeNumericUpDown";
 			this.longTimeNumericUpDown.Size = new System.Drawing.Size(48, 22);
 			this.longTimeNumericUpDown.TabIndex = 14;
-			this.longTimeNumericUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right;
 			this.longTimeNumericUpDown.Value = new decimal(new int[] {
             500,
             0,
@@ -245,7 +243,6 @@ namespace Todo {
 			this.speedNumericUpDown.Name = "speedNumericUpDown";
 			this.speedNumericUpDown.Size = new System.Drawing.Size(48, 22);
 			this.speedNumericUpDown.TabIndex = 9;
-			this.speedNumericUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right;
 			this.speedNumericUpDown.Value = new decimal(new int[] {
             9,
             0,

@@ -628,7 +628,6 @@ namespace Todo
 			this.noticeNumericUpDown.Name = "noticeNumericUpDown";
 			this.noticeNumericUpDown.Size = new System.Drawing.Size( 47, 22 );
 			this.noticeNumericUpDown.TabIndex = 13;
-			this.noticeNumericUpDown.TextAlign = HorizontalAlignment.Right;
 			this.noticeNumericUpDown.Value = new decimal( new int[] {
             999,
             0,

@@ -89,6 +89,31 @@ namespace ToDo.Tests
         }
 
         [Fact]
+        public void StripDrawsEveryLitPixelOfACharacterAsADot()
+        {
+            using (var strip = new Strip(0, Strip.Todo("■", DateTime.Today)))
+            {
+                // On a fresh board the first tick draws the first character just right of the visible width.
+                Modal.Call(strip.Form, "DispStart");
+                strip.Field<System.Windows.Forms.Timer>("timer").Stop();
+                Modal.Call(strip.Form, "timer_Tick", strip.Form, EventArgs.Empty);
+                Assert.Equal("■", strip.Field<string>("text"));
+
+                var glyph = strip.Field<Bitmap>("charCanvas");
+                var board = strip.Field<Bitmap>("boardCanvas");
+                int lit = 0, dotPixels = 0;
+                for (int x = 0; x < glyph.Width; x++)
+                    for (int y = 0; y < glyph.Height; y++)
+                        if (glyph.GetPixel(x, y).B != 0) lit++;
+                for (int x = strip.Form.Width; x < board.Width; x++)
+                    for (int y = 0; y < board.Height; y++)
+                        if (board.GetPixel(x, y).ToArgb() == Color.Red.ToArgb()) dotPixels++;
+                Assert.NotEqual(0, lit);
+                Assert.Equal(lit * 4, dotPixels);     // each dot is 2 x 2 pixels
+            }
+        }
+
+        [Fact]
         public void LeftClickHidesForShortTimeAndRightClickOpensTheMenu()
         {
             using (var strip = new Strip(0))
