@@ -227,6 +227,7 @@ namespace FenviVan
 				if( components != null ) {
 					components.Dispose();
 				}
+				dataFont.Dispose();
 			}
 			base.Dispose( disposing );
 		}
@@ -258,11 +259,11 @@ namespace FenviVan
 
 			if(rect.Top < headerHeight) {
 				if(rect.Left < nameWidth) {
-					g.Clip = new Region(this.headerNameRect);
+					g.SetClip(this.headerNameRect);
 					drawHeaderName(g, 0, 0, nameWidth, headerHeight);
 				}
 				if(rect.Right > nameWidth) {
-					g.Clip = new Region(this.headerRect);
+					g.SetClip(this.headerRect);
 					drawHeader(g, ixBegin + dataPos.X, ixEnd + dataPos.X, cx0, 0, dataUnitWidth, headerHeight);
 				}
 			}
@@ -271,22 +272,22 @@ namespace FenviVan
 			// spill into a neighbouring pane.
 			if(rect.Bottom > headerHeight && rect.Top < this.dataRect.Bottom) {
 				if(rect.Left < nameWidth) {
-					g.Clip = new Region(this.dataNameRect);
+					g.SetClip(this.dataNameRect);
 					drawDataName(g, iyBegin + dataPos.Y, iyEnd + dataPos.Y, 0, cy0, nameWidth, dataUnitHeight);
 				}
 				if(rect.Right > nameWidth) {
-					g.Clip = new Region(this.dataRect);
+					g.SetClip(this.dataRect);
 					drawData(g, ixBegin + dataPos.X, iyBegin + dataPos.Y, ixEnd + dataPos.X, iyEnd + dataPos.Y, cx0, cy0, dataUnitWidth, dataUnitHeight);
 				}
 			}
 
 			if(rect.Bottom > this.dataRect.Bottom) {
 				if(rect.Left < nameWidth) {
-					g.Clip = new Region(this.footerNameRect);
+					g.SetClip(this.footerNameRect);
 					drawFooterName(g, 0, this.footerNameRect.Top, nameWidth, footerHeight);
 				}
 				if(rect.Right > nameWidth) {
-					g.Clip = new Region(this.footerRect);
+					g.SetClip(this.footerRect);
 					drawFooter(g, ixBegin + dataPos.X, ixEnd + dataPos.X, cx0, this.footerRect.Top, dataUnitWidth, footerHeight);
 				}
 			}
@@ -1101,15 +1102,12 @@ namespace FenviVan
 			return (new Rectangle(nameWidth + (ix - dataPos.X) * dataUnitWidth, headerHeight + (iy - dataPos.Y) * dataUnitHeight, dataUnitWidth, dataUnitHeight));
 		}
 
-		/// <summary>
-		/// The footer rectangles are returned at y 0, not at the footer's real position.
-		/// </summary>
 		private Rectangle GetFooterNameRect() {
-			return (new Rectangle(0, 0, nameWidth, footerHeight));
+			return (new Rectangle(0, footerNameRect.Top, nameWidth, footerHeight));
 		}
 
 		private Rectangle GetFooterRect(int ix) {
-			return (new Rectangle(nameWidth + (ix - dataPos.X) * dataUnitWidth, 0, dataUnitWidth, footerHeight));
+			return (new Rectangle(nameWidth + (ix - dataPos.X) * dataUnitWidth, footerRect.Top, dataUnitWidth, footerHeight));
 		}
 
 		/// <summary>

@@ -172,7 +172,12 @@ namespace FenviVan.Tests
                 Assert.Equal(new Point(0, 1), new Point(x, y));
                 Assert.Equal(new Rectangle(200, 30, 100, 10), rect);
                 Assert.Equal(4, wnd.GetPointDataInfo(new Point(10, 190), ref x, ref y, ref rect));
+                int footerY = 190 - SystemInformation.HorizontalScrollBarHeight;
+                Assert.Equal(4, wnd.GetPointDataInfo(new Point(10, footerY), ref x, ref y, ref rect));
+                Assert.True(rect.Contains(10, footerY), rect.ToString());
                 Assert.Equal(5, wnd.GetPointDataInfo(new Point(250, 190), ref x, ref y, ref rect));
+                Assert.Equal(5, wnd.GetPointDataInfo(new Point(250, footerY), ref x, ref y, ref rect));
+                Assert.True(rect.Contains(250, footerY), rect.ToString());
                 Assert.Equal(-1, wnd.GetPointDataInfo(new Point(419 - W / 2, 60), ref x, ref y, ref rect));
             }
         }
