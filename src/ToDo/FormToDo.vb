@@ -63,7 +63,7 @@ Public Class FormToDo
         FormToDoView()
     End Sub
 
-    Private Sub FormToDo_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub FormToDo_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         '閉じられる、あるいは隠れる際に、なにか書き込まれていた内容と
         'テキストボックスの内容が異なっていれば終了時に保存するか否かの
         '選択ダイアログをだす
@@ -71,9 +71,10 @@ Public Class FormToDo
         If fsc.CBPointSaveCheck Then
             FormPointSave()
         End If
-        ' Cancelling turns every close into a hide, so the form and tray icon stay alive and
-        ' double-clicking the icon can show it again; 終了 takes the icon away first and so ends.
-        e.Cancel = NotifyIcon1.Visible
+        ' Cancelling turns the user's close into a hide, so the form and tray icon stay alive and
+        ' double-clicking the icon can show it again; 終了 takes the icon away first and so ends,
+        ' and a Windows shutdown is not held up.
+        e.Cancel = NotifyIcon1.Visible AndAlso e.CloseReason = CloseReason.UserClosing
         Me.Visible = False
     End Sub
 
@@ -100,6 +101,7 @@ Public Class FormToDo
     End Sub
 
     Private Sub BtnNextDay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnNextDay.Click
+        TxtPlanCheck()
         '日付を1日プラス
         dDate = DateAdd("d", 1, dDate)
         '各種表示設定
@@ -107,6 +109,7 @@ Public Class FormToDo
     End Sub
 
     Private Sub BtnDayBefor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnDayBefor.Click
+        TxtPlanCheck()
         '日付を1日マイナス
         dDate = DateAdd("d", -1, dDate)
         '各種表示設定
@@ -169,7 +172,9 @@ Public Class FormToDo
 
     'カレンダーフォームで指定された日付をこちらの日付変数へとセットする
     Public Sub setDate(ByVal selectDate As Date)
-        ' This only sets the date; the caller must call setTextBox to show that day's text.
+        ' This only sets the date, after asking to save changed text; the caller must call
+        ' setTextBox to show that day's text.
+        TxtPlanCheck()
         dDate = selectDate
     End Sub
 

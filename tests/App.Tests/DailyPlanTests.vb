@@ -32,6 +32,13 @@ Public Class DailyPlanTests
         form.BtnNextDay.PerformClick()
         form.BtnNextDay.PerformClick()
         Assert.Equal("明日の予定", form.TxtPlan.Text)
+
+        form.TxtPlan.Text = "明日の予定を変えた"         ' changed text: asked before the day changes
+        Using answers As New Modal(MsgBoxResult.Ok)
+            form.BtnDayBefor.PerformClick()
+            Assert.Single(answers.Messages)
+        End Using
+        Assert.Equal("明日の予定を変えた", Store.iniRead(Today.AddDays(1)))
     End Sub
 
     <Fact>
@@ -39,11 +46,15 @@ Public Class DailyPlanTests
         Dim day = New Date(2026, 3, 3)
         Store.iniWrite(day, "ひな祭り")
         Dim form = Start()
+        form.TxtPlan.Text = "今日の予定"
         form.BtnCalendar.PerformClick()
         Modal.Pump()
         Dim calendar = Application.OpenForms.OfType(Of FormCalender)().Single()
-        Modal.Raise(calendar.Calendar, "OnDateSelected", New DateRangeEventArgs(day, day))
-        Modal.Pump()
+        Using answers As New Modal(MsgBoxResult.Ok)
+            Modal.Raise(calendar.Calendar, "OnDateSelected", New DateRangeEventArgs(day, day))
+            Modal.Pump()
+        End Using
+        Assert.Equal("今日の予定", Store.iniRead(Today))
         Assert.Equal(CStr(day), form.yymmdd.Text)
         Assert.Equal("ひな祭り", form.TxtPlan.Text)
         Assert.True(calendar.IsDisposed)
