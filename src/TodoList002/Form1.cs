@@ -228,7 +228,7 @@ namespace TodoList002
 
         private void BodyWrite()
         {
-            // Write errors are ignored here, so a failed save shows no message.
+            // A write error shows a message, so a failed save at closing is not passed over.
             try
             {               
                 // Each item becomes one line "flag,text\r\n", where flag is "1" for checked and
@@ -254,6 +254,7 @@ namespace TodoList002
             catch
             {
                 //ファイルの書き込みエラー
+                MessageBox.Show("ファイルの書き込みエラー");
             }
         }
 
@@ -321,6 +322,7 @@ namespace TodoList002
         //保存
         private void button1_Click(object sender, EventArgs e)
         {
+            textBox1.Text = "";
             BodyWrite();
         }
 
@@ -349,10 +351,13 @@ namespace TodoList002
                     String stBuffer2 = stBuffer;
                     // The split stops at the first comma, so the item text may hold commas: "1,buy
                     // milk, eggs" gives flag "1" and text "buy milk, eggs". A flag other than "0"
-                    // or "1" skips the line. A line without a comma has no stbf[1], and the
-                    // exception ends the load in the empty catch, keeping only the items already
-                    // added.
+                    // or "1" skips the line, and so does a line without a comma, which has no
+                    // text.
                     string[] stbf = stBuffer2.Split(new char[] { ',' }, 2);
+                    if (stbf.Length < 2)
+                    {
+                        continue;
+                    }
                     if (stbf[0] == "0")
                     {
                         checkedListBox1.Items.Add(stbf[1].ToString(), false);
@@ -390,11 +395,16 @@ namespace TodoList002
                 string[] buffers = Edit_data.Split('\n');
                 String buffer;
                 //読込
-                for (int i = 0, num = buffers.Length - 1; i < num; i++)
+                for (int i = 0, num = buffers.Length; i < num; i++)
                 {
                     buffer = buffers[i];
                     String buffer2 = buffer;
                     string[] stbf = buffer2.Split(new char[] { ',' }, 2);
+                    // A blank line or one without a comma has no text and is skipped.
+                    if (stbf.Length < 2)
+                    {
+                        continue;
+                    }
                     if (stbf[0] == "0")
                     {
                         checkedListBox1.Items.Add(stbf[chk], false);
@@ -575,6 +585,7 @@ namespace TodoList002
             else
             {
                 // Answering No writes the list to FormData.tdo in the program folder.
+                textBox1.Text = "";
                 BodyWrite();
                 return;
             }

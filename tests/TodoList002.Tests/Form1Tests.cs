@@ -24,6 +24,15 @@ namespace TodoList002.Tests
                 }
                 Assert.False(window.Form.IsDisposed);
                 Assert.Equal("0,牛乳を買う\r\n1,会議, 14時\r\n", File.ReadAllText(ListWindow.DataFile, ListWindow.ShiftJis));
+
+                File.Delete(ListWindow.DataFile);
+                Directory.CreateDirectory(ListWindow.DataFile);   // the file cannot be written
+                using (var modal = new Modal(Modal.Press(DialogResult.OK), Modal.Press(DialogResult.No)))
+                {
+                    try { window.Form.Close(); }
+                    finally { Directory.Delete(ListWindow.DataFile); }
+                    Assert.Equal(new[] { "ファイルの書き込みエラー", "終了しますか？" }, modal.Messages);
+                }
             }
         }
 
@@ -193,6 +202,15 @@ namespace TodoList002.Tests
                     window.Click("開くOToolStripMenuItem");
                 }
                 Assert.Equal(new[] { "0,牛乳を買う", "1,会議, 14時", "0,掃除" }, window.Items());
+
+                // Each write to FormData.tdo holds the list once, after a save or another write.
+                using (new Modal(Modal.Press(DialogResult.No)))
+                {
+                    window.Click("開くOToolStripMenuItem");
+                }
+                Assert.Equal(Data, File.ReadAllText(ListWindow.DataFile, ListWindow.ShiftJis));
+                Modal.Call(window.Form, "button1_Click", window.Form, System.EventArgs.Empty);
+                Assert.Equal(Data, File.ReadAllText(ListWindow.DataFile, ListWindow.ShiftJis));
             }
             File.Delete(other);
         }
@@ -206,9 +224,13 @@ namespace TodoList002.Tests
                 Modal.Call(window.Form, "BodyWrite", other);
                 Assert.Equal(Data, File.ReadAllText(other, ListWindow.ShiftJis));
 
-                File.WriteAllText(other, "1,a,b\r\n2,skipped\r\n0,c\r\n1\r\n1,never read\r\n", ListWindow.ShiftJis);
+                File.WriteAllText(other, "1,a,b\r\n2,skipped\r\n0,c\r\n1\r\n1,never lost\r\n", ListWindow.ShiftJis);
                 Modal.Call(window.Form, "read_file", other);
-                Assert.Equal(new[] { "1,a,b", "0,c" }, window.Items());
+                Assert.Equal(new[] { "1,a,b", "0,c", "1,never lost" }, window.Items());
+
+                Modal.Field<TextBox>(window.Form, "textBox1").Text = "0,d\r\n\r\n1,e";
+                Modal.Call(window.Form, "button2_Click", window.Form, System.EventArgs.Empty);
+                Assert.Equal(new[] { "0,d", "1,e" }, window.Items());
             }
             File.Delete(other);
         }
