@@ -114,6 +114,8 @@ namespace Todo
 			// Disposing the tray icon removes it from the notification area when the form closes.
 			notifyIcon.Dispose();
 			overForm.Dispose();
+			SystemEvents.DisplaySettingsChanged -= new EventHandler(SystemEvents_DisplaySettingChanged);
+			SystemEvents.UserPreferenceChanged -= new UserPreferenceChangedEventHandler(SystemEvents_UserPreferenceChanged);
 		}		
 		#endregion
 //----------------------------------------------------------------------------------
@@ -202,6 +204,7 @@ namespace Todo
 				// 次に表示するニュース情報探査
 				dispIndex = GetNextDispIndex( dispIndex );
 				charIndex = 0;
+				if( charBrush != null ) charBrush.Dispose();
 
 				if( dispIndex != -1 ){
 					// dispIndex encodes two slots per record. An even value is record index * 2,
@@ -332,6 +335,7 @@ namespace Todo
 		{
 			TodoListForm dlg = new TodoListForm();
 			dlg.ShowDialog();
+			dlg.Dispose();
 			
 			// The list is saved only when the dialog changed something.
 			if( TodoData.Modified )
@@ -411,6 +415,7 @@ namespace Todo
 		private void DispStart()
 		{
 			// 画面キャンバス初期化
+			if( boardCanvas != null ) boardCanvas.Dispose();
 			boardCanvas = new Bitmap(Width + CHAR_HEIGHT*12 ,DISP_HEIGHT);
 			Graphics g = Graphics.FromImage (boardCanvas );
 			g.Clear(BackColor);

@@ -155,7 +155,8 @@ namespace ToDo.Models
         }
 
         /// <summary>
-        /// A missing, unopenable or unreadable file yields an empty list rather than an exception.
+        /// A missing file yields an empty list; an unopenable or unreadable one throws, so that no
+        /// later save overwrites the stored tasks with an empty list.
         /// </summary>
         private List<Task> LoadTaskData()
         {
@@ -169,7 +170,7 @@ namespace ToDo.Models
                 {
                     fs = new FileStream(XmlFileName, FileMode.Open, FileAccess.Read);
                 }
-                catch (Exception ex) { }
+                catch (Exception ex) { throw; }
                 if (fs != null)
                 {
                     try
@@ -183,9 +184,9 @@ namespace ToDo.Models
                     }
                     catch (Exception ex)
                     {
-                        // A corrupt file is treated as empty, and the next successful save
-                        // overwrites it with only the in-memory tasks.
-                        tasks = new List<Task>();
+                        // A corrupt file is not treated as empty: the error reaches the caller,
+                        // so no save overwrites it with only the in-memory tasks.
+                        throw;
                     }
                     finally
                     {

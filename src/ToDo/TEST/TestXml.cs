@@ -35,9 +35,10 @@ namespace ToDo.TEST
 			foreach (var val in q)
 			{
 				// The new file name is ID followed by NO; if several GROUPs match, the last one
-				// wins, and with none the name stays empty.
+				// wins, and with none no file is written.
 				newfileNM = val.Element("ID").Value + val.Element("NO").Value;
 			}
+			if (newfileNM == "") return;
 
 			// xmlファイルの作成
 			string strxml = "<?xml version='1.0' encoding='SJIS' ?><TASKS></TASKS>";
