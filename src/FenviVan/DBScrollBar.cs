@@ -119,7 +119,7 @@ namespace FenviVan
                     this.RedrawButton(pushedButton);
                     // Fires once right away; the timer only adds repeats while the button stays
                     // held.
-                    this.ButtonDownEven();
+                    this.RaiseButtonDown();
                     this.eventTimer.Start();
                 }
 
@@ -183,7 +183,7 @@ namespace FenviVan
             if (pushedButton == 1 || pushedButton == 2 || pushedButton == 4 || pushedButton == 5)
             {
                 //マウスが押されたままになっていて、ボタンが押されたままで通常であるか次かの判断ができる
-                this.ButtonDownEven();
+                this.RaiseButtonDown();
             }
         }
 
@@ -236,7 +236,7 @@ namespace FenviVan
             this.Invalidate(rect);
         }
 
-        private void ButtonDownEven()
+        private void RaiseButtonDown()
         {
             if (this.ButtonDown != null && this.buttonEventEnabled)
             {

@@ -134,7 +134,7 @@ namespace FenviVan
 		}
 
 		public CursorType SelectCursorType {
-			set { selectCursorType = (CursorType) value; }
+			set { selectCursorType = value; }
 		}
 
 
@@ -1116,7 +1116,7 @@ namespace FenviVan
 		/// positions in the cached records and the selected record is stored with them.
 		/// </summary>
 		private void SetSelect(int columnIndex, int rowIndex) {
-			int selectedRowIndex2;
+			int previousRowIndex;
 			Rectangle rect;
 			if(selectCursorType == CursorType.Row || selectCursorType == CursorType.Both)
 			{
@@ -1124,12 +1124,12 @@ namespace FenviVan
 				{
 					return;
 				}
-				selectedRowIndex2 = this.selectedRowIndex;
+				previousRowIndex = this.selectedRowIndex;
 				if (dataSize.Height == Unlimited) {
 					if (rowIndex >= rowRecordList.Count) {
 						return;
 					}
-					selectedRowIndex2 = GetRowRecordIndex(selectedRowRecord);
+					previousRowIndex = GetRowRecordIndex(selectedRowRecord);
 					this.selectedRowIndex = rowIndex;
 					selectedRowRecord = (rowIndex == -1) ? null : rowRecordList[this.selectedRowIndex];
 				} else {
@@ -1138,9 +1138,9 @@ namespace FenviVan
 				}
 				// Repaints the full-width band of both the old and the new row, so the highlight
 				// moves.
-				if(this.selectedRowIndex != selectedRowIndex2) {
-					if(selectedRowIndex2 != -1) {
-						rect = GetDataNameRect(selectedRowIndex2);
+				if(this.selectedRowIndex != previousRowIndex) {
+					if(previousRowIndex != -1) {
+						rect = GetDataNameRect(previousRowIndex);
 						rect.Width = this.ClientRectangle.Width;
 						Invalidate(rect);
 					}
@@ -1158,21 +1158,21 @@ namespace FenviVan
 				if(columnIndex < -1 || columnIndex >= dataSize.Width) {
 					return;
 				}
-				int selectedColumnIndex2 = this.selectedColumnIndex;
+				int previousColumnIndex = this.selectedColumnIndex;
 				if (dataSize.Width == Unlimited) {
 					if (columnIndex >= columnRecordList.Count) {
 						return;
 					}
-					selectedColumnIndex2 = GetColumnRecordIndex(selectedColumnRecord);
+					previousColumnIndex = GetColumnRecordIndex(selectedColumnRecord);
 					this.selectedColumnIndex = columnIndex;
 					selectedColumnRecord = (columnIndex == -1) ? null : columnRecordList[this.selectedColumnIndex];
 				} else {
 					this.selectedColumnIndex = columnIndex;
 					EnsureVisible(columnIndex, dataPos.Y);
 				}
-				if(this.selectedColumnIndex != selectedColumnIndex2) {
-					if(selectedColumnIndex2 != -1) {
-						rect = GetHeaderRect(selectedColumnIndex2);
+				if(this.selectedColumnIndex != previousColumnIndex) {
+					if(previousColumnIndex != -1) {
+						rect = GetHeaderRect(previousColumnIndex);
 						rect.Height = this.ClientRectangle.Height;
 						Invalidate(rect);
 					}
