@@ -2,7 +2,7 @@ using System;
 using System.Windows.Forms;
 
 using ToDo.Com;
-using ToDoMain = Todo.MainForm;
+using Todo;
 
 namespace ToDo
 {
@@ -30,7 +30,7 @@ namespace ToDo
 				Application.EnableVisualStyles();
 				Application.SetCompatibleTextRenderingDefault(false);
 				Application.ThreadException +=new System.Threading.ThreadExceptionEventHandler(Application_ThreadException);
-				Application.Run(new ToDoMain());
+				Application.Run(new MainForm());
 				// Runs only after the main form closes; a handled thread exception calls
 				// Environment.Exit instead and skips this release.
 				mt.ReleaseMutex(); // Mutexハンドルを手放す

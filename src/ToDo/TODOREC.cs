@@ -26,7 +26,7 @@ namespace Todo
 		/// <summary>
 		/// True when every field that TodoDialog edits holds the same value in both records.
 		/// </summary>
-		public bool Eqauls(TODOREC other)
+		public bool Equals(TODOREC other)
 		{
 			return rgstDate == other.rgstDate
 				&& todoDate == other.todoDate

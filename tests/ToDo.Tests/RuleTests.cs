@@ -46,7 +46,7 @@ namespace ToDo.Tests
             TodoData.TodoRecList = new List<TODOREC>();
             TodoData.Load();
             var loaded = TodoData.TodoRecList.Single();
-            Assert.True(loaded.Eqauls(todo));
+            Assert.True(loaded.Equals(todo));
             Assert.Equal(todo.compDate, loaded.compDate);
             Assert.Equal(1, TodoData.Position);
             Assert.False(TodoData.Modified);

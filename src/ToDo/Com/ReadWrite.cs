@@ -28,10 +28,7 @@ namespace ToDo.Com
 		{
 			// The empty key and value make SelectGroup skip filtering, so every GROUP element is
 			// returned.
-			List<XElement> result = new List<XElement>();
-			result = SelectGroup(string.Empty, string.Empty);
-
-			return result;
+			return SelectGroup(string.Empty, string.Empty);
 		}
 
 		/// <summary>

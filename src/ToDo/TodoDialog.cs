@@ -318,7 +318,7 @@ namespace Todo
 					todoRec.charColor = this.todoRecList[this.todoListForm.SelectedRowIndex].charColor;
 				}
 
-				if ( todoRec.Eqauls( this.todoRecList[this.todoListForm.SelectedRowIndex] ) ) {
+				if ( todoRec.Equals( this.todoRecList[this.todoListForm.SelectedRowIndex] ) ) {
 					return true;
 				}
 			}
