@@ -27,11 +27,11 @@ Partial Class FormToDo
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FormToDo))
         Me.NotifyIcon1 = New System.Windows.Forms.NotifyIcon(Me.components)
         Me.ContexMenu1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
-        Me.ToDoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.設定ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.起動ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.終了ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.yymmdd = New System.Windows.Forms.Label
-        Me.BtnSava = New System.Windows.Forms.Button
+        Me.BtnSave = New System.Windows.Forms.Button
         Me.BtnCalendar = New System.Windows.Forms.Button
         Me.BtnDelete = New System.Windows.Forms.Button
         Me.BtnDayBefor = New System.Windows.Forms.Button
@@ -49,16 +49,16 @@ Partial Class FormToDo
         '
         'ContexMenu1
         '
-        Me.ContexMenu1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToDoToolStripMenuItem, Me.起動ToolStripMenuItem, Me.終了ToolStripMenuItem})
+        Me.ContexMenu1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.設定ToolStripMenuItem, Me.起動ToolStripMenuItem, Me.終了ToolStripMenuItem})
         Me.ContexMenu1.Name = "ContexMenu1"
         Me.ContexMenu1.Size = New System.Drawing.Size(95, 70)
         Me.ContexMenu1.Text = "終了"
         '
-        'ToDoToolStripMenuItem
+        '設定ToolStripMenuItem
         '
-        Me.ToDoToolStripMenuItem.Name = "ToDoToolStripMenuItem"
-        Me.ToDoToolStripMenuItem.Size = New System.Drawing.Size(94, 22)
-        Me.ToDoToolStripMenuItem.Text = "設定"
+        Me.設定ToolStripMenuItem.Name = "設定ToolStripMenuItem"
+        Me.設定ToolStripMenuItem.Size = New System.Drawing.Size(94, 22)
+        Me.設定ToolStripMenuItem.Text = "設定"
         '
         '起動ToolStripMenuItem
         '
@@ -81,14 +81,14 @@ Partial Class FormToDo
         Me.yymmdd.TabIndex = 2
         Me.yymmdd.Text = "日付を表示"
         '
-        'BtnSava
+        'BtnSave
         '
-        Me.BtnSava.Location = New System.Drawing.Point(2, 192)
-        Me.BtnSava.Name = "BtnSava"
-        Me.BtnSava.Size = New System.Drawing.Size(72, 24)
-        Me.BtnSava.TabIndex = 3
-        Me.BtnSava.Text = "変更を保存"
-        Me.BtnSava.UseVisualStyleBackColor = True
+        Me.BtnSave.Location = New System.Drawing.Point(2, 192)
+        Me.BtnSave.Name = "BtnSave"
+        Me.BtnSave.Size = New System.Drawing.Size(72, 24)
+        Me.BtnSave.TabIndex = 3
+        Me.BtnSave.Text = "変更を保存"
+        Me.BtnSave.UseVisualStyleBackColor = True
         '
         'BtnCalendar
         '
@@ -147,7 +147,7 @@ Partial Class FormToDo
         Me.Controls.Add(Me.BtnCalendar)
         Me.Controls.Add(Me.BtnDayBefor)
         Me.Controls.Add(Me.BtnDelete)
-        Me.Controls.Add(Me.BtnSava)
+        Me.Controls.Add(Me.BtnSave)
         Me.Controls.Add(Me.yymmdd)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Location = New System.Drawing.Point(100, 100)
@@ -161,11 +161,11 @@ Partial Class FormToDo
     End Sub
     Friend WithEvents NotifyIcon1 As System.Windows.Forms.NotifyIcon
     Friend WithEvents ContexMenu1 As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents ToDoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 設定ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 起動ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 終了ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents yymmdd As System.Windows.Forms.Label
-    Friend WithEvents BtnSava As System.Windows.Forms.Button
+    Friend WithEvents BtnSave As System.Windows.Forms.Button
     Friend WithEvents BtnCalendar As System.Windows.Forms.Button
     Friend WithEvents BtnDelete As System.Windows.Forms.Button
     Friend WithEvents BtnDayBefor As System.Windows.Forms.Button

@@ -46,7 +46,7 @@ Public Class FormToDo
         FormResizeSet()
     End Sub
 
-    Private Sub 設定ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToDoToolStripMenuItem.Click
+    Private Sub 設定ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 設定ToolStripMenuItem.Click
         FormSetUp.Show()
     End Sub
 
@@ -121,7 +121,7 @@ Public Class FormToDo
         FormCalender.Show()
     End Sub
 
-    Private Sub BtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSava.Click
+    Private Sub BtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSave.Click
         '内容を保存する
         Answer = MsgBox("内容を保存しますか？", MsgBoxStyle.OkCancel, "処理選択")
         Select Case Answer
@@ -234,7 +234,7 @@ Public Class FormToDo
         TxtPlan.Height = formHeight - 97
         TxtPlan.Width = formWidth - 14
         If formHeight > 61 Then
-            BtnSava.Location = New System.Drawing.Point(2, formHeight - 61)
+            BtnSave.Location = New System.Drawing.Point(2, formHeight - 61)
         End If
         If formWidth > 82 And formHeight > 61 Then
             BtnDelete.Location = New System.Drawing.Point(formWidth - 82, formHeight - 61)

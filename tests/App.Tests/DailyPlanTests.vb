@@ -65,9 +65,9 @@ Public Class DailyPlanTests
         Dim form = Start()
         form.TxtPlan.Text = "買い物"
         Using answers As New Modal(MsgBoxResult.Cancel, MsgBoxResult.Ok)
-            form.BtnSava.PerformClick()
+            form.BtnSave.PerformClick()
             Assert.Equal("", Store.iniRead(Today))
-            form.BtnSava.PerformClick()
+            form.BtnSave.PerformClick()
             Assert.Equal({"内容を保存しますか？", "内容を保存しますか？"}, answers.Messages)
         End Using
         Assert.Equal("買い物", Store.iniRead(Today))
@@ -75,7 +75,7 @@ Public Class DailyPlanTests
         form.BtnNextDay.PerformClick()
         form.TxtPlan.Text = ""
         Using answers As New Modal(MsgBoxResult.Ok, MsgBoxResult.Ok)
-            form.BtnSava.PerformClick()
+            form.BtnSave.PerformClick()
             Assert.Equal("未入力です。", answers.Messages.Last())
         End Using
         Assert.Equal(CStr(Today), form.yymmdd.Text)
@@ -122,7 +122,7 @@ Public Class DailyPlanTests
     <Fact>
     Public Sub SetupBoxKeepsPositionAndSizeForTheNextStart()
         Dim form = Start()
-        form.ToDoToolStripMenuItem.PerformClick()
+        form.設定ToolStripMenuItem.PerformClick()
         Modal.Pump()
         Dim setup = Application.OpenForms.OfType(Of FormSetUp)().Single()
         setup.CBPointSave.Checked = True
@@ -161,7 +161,7 @@ Public Class DailyPlanTests
     Public Sub ThePlaceholderIsNeverStoredNorCountsAsAChange()
         Dim form = Start()
         Using answers As New Modal(MsgBoxResult.Ok)
-            form.BtnSava.PerformClick()
+            form.BtnSave.PerformClick()
             form.Close()
             Assert.Single(answers.Messages)             ' the save question alone
         End Using
