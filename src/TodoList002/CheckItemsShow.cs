@@ -23,8 +23,8 @@ namespace TodoList002
                     listBox1.Items.Add(item);
                 }
             };
-            // Form1 opens this window only while fom is 0.
-            FormClosed += (sender, e) => form1.fom = 0;
+            // Form1 opens this window only while checkItemsShowOpen is 0.
+            FormClosed += (sender, e) => form1.checkItemsShowOpen = 0;
         }
     }
 }

@@ -464,8 +464,8 @@ namespace TodoList002
         private OpenFileDialog openFileDialog1;
         private SaveFileDialog saveFileDialog1;
         private ToolStripMenuItem 設定SToolStripMenuItem;
-        public int fom;
-        public int fom2;
+        public int checkItemsShowOpen;
+        public int todoEditOpen;
         private CheckedListBox MyChecklist;
     }
 }

@@ -129,7 +129,6 @@ namespace TodoList002
 
 
             int selectindex = checkedListBox1.SelectedIndex;
-            int itemCount = checkedListBox1.Items.Count;
             string selectedItem = checkedListBox1.SelectedItem.ToString();
 
             var _selectItemE = new SelectItemE();
@@ -157,11 +156,11 @@ namespace TodoList002
 
             if (ToDoEditformload != null && !ToDoEditformload.IsDisposed)//オブジェクトが存在しているか(使われているかどうか)の判定
             {
-                if (fom2 == 0)
+                if (todoEditOpen == 0)
                 {
                     ToDoEditformload.form1 = this;
                     ToDoEditformload.Show();
-                    fom2 = 1;
+                    todoEditOpen = 1;
                 }
             }
             else
@@ -335,36 +334,33 @@ namespace TodoList002
                 // The list is cleared before the existence check, so a missing file leaves an
                 // empty list.
                 checkedListBox1.Items.Clear();
-                string filePath = file_name;
-
                 //ファイル存在チェック
-                if (!System.IO.File.Exists(filePath))
+                if (!System.IO.File.Exists(file_name))
                 {
                     return;//存在しないなら終了
                 }
 
-                System.IO.StreamReader sr = new System.IO.StreamReader(filePath, System.Text.Encoding.GetEncoding("Shift_JIS"));
+                System.IO.StreamReader sr = new System.IO.StreamReader(file_name, System.Text.Encoding.GetEncoding("Shift_JIS"));
                 string stBuffer;
                 //読込
                 while ((stBuffer = sr.ReadLine()) != null)
                 {
-                    String stBuffer2 = stBuffer;
                     // The split stops at the first comma, so the item text may hold commas: "1,buy
                     // milk, eggs" gives flag "1" and text "buy milk, eggs". A flag other than "0"
                     // or "1" skips the line, and so does a line without a comma, which has no
                     // text.
-                    string[] stbf = stBuffer2.Split(new char[] { ',' }, 2);
+                    string[] stbf = stBuffer.Split(new char[] { ',' }, 2);
                     if (stbf.Length < 2)
                     {
                         continue;
                     }
                     if (stbf[0] == "0")
                     {
-                        checkedListBox1.Items.Add(stbf[1].ToString(), false);
+                        checkedListBox1.Items.Add(stbf[1], false);
                     }
                     else if (stbf[0] == "1")
                     {
-                        checkedListBox1.Items.Add(stbf[1].ToString(), true);
+                        checkedListBox1.Items.Add(stbf[1], true);
                         
                     }
 
@@ -386,7 +382,6 @@ namespace TodoList002
         private void button2_Click(object sender, EventArgs e)
         {
 
-            int chk = 1;
             checkedListBox1.Items.Clear();
                 string Body_data = textBox1.Text;
                 // Removing "\r" lets a single split on '\n' handle both "\r\n" and bare "\n" line
@@ -398,8 +393,7 @@ namespace TodoList002
                 for (int i = 0, num = buffers.Length; i < num; i++)
                 {
                     buffer = buffers[i];
-                    String buffer2 = buffer;
-                    string[] stbf = buffer2.Split(new char[] { ',' }, 2);
+                    string[] stbf = buffer.Split(new char[] { ',' }, 2);
                     // A blank line or one without a comma has no text and is skipped.
                     if (stbf.Length < 2)
                     {
@@ -407,11 +401,11 @@ namespace TodoList002
                     }
                     if (stbf[0] == "0")
                     {
-                        checkedListBox1.Items.Add(stbf[chk], false);
+                        checkedListBox1.Items.Add(stbf[1], false);
                     }
                     else
                     {
-                        checkedListBox1.Items.Add(stbf[chk], true);
+                        checkedListBox1.Items.Add(stbf[1], true);
                     }
                 }
             
@@ -500,13 +494,14 @@ namespace TodoList002
             {
                 if (_CheckItemsShow != null && !_CheckItemsShow.IsDisposed)//オブジェクトが存在しているか(使われているかどうか)の判定
                 {
-                    // As with fom2, the window opens only while fom is 0, and fom is set to 1
+                    // As with todoEditOpen, the window opens only while checkItemsShowOpen is 0, and
+                    // checkItemsShowOpen is set to 1
                     // after it opens.
-                    if (fom == 0)
+                    if (checkItemsShowOpen == 0)
                     {
                         _CheckItemsShow.form1 = this;
                         _CheckItemsShow.Show();
-                        fom = 1;
+                        checkItemsShowOpen = 1;
                     }
                 }
                 else

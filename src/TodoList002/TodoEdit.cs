@@ -24,8 +24,8 @@ namespace TodoList002
             AcceptButton = addButton;
             Controls.Add(textBox1);
             Controls.Add(addButton);
-            // Form1 opens this window from its 編集 menu only while fom2 is 0.
-            FormClosed += (sender, e) => form1.fom2 = 0;
+            // Form1 opens this window from its 編集 menu only while todoEditOpen is 0.
+            FormClosed += (sender, e) => form1.todoEditOpen = 0;
         }
 
         private void addButton_Click(object sender, EventArgs e)

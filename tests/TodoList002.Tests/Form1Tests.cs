@@ -51,10 +51,10 @@ namespace TodoList002.Tests
                 window.Click("追加ToolStripMenuItem");
                 add("一");
                 window.Click("toolStripMenuItem1");
-                Assert.Equal(1, window.Form.fom2);
+                Assert.Equal(1, window.Form.todoEditOpen);
                 window.Click("toolStripMenuItem1");           // already open: no second window
                 add("二");
-                Assert.Equal(0, window.Form.fom2);
+                Assert.Equal(0, window.Form.todoEditOpen);
                 window.Key(Keys.Enter);
                 add("三");
                 window.Key(Keys.Control | Keys.T);
@@ -140,9 +140,9 @@ namespace TodoList002.Tests
                 window.Click("チェックしたTodoを表示するToolStripMenuItem");
                 var shown = ListWindow.Opened<CheckItemsShow>();
                 Assert.Equal(new object[] { "会議, 14時" }, Modal.Field<ListBox>(shown, "listBox1").Items.Cast<object>());
-                Assert.Equal(1, window.Form.fom);
+                Assert.Equal(1, window.Form.checkItemsShowOpen);
                 shown.Close();
-                Assert.Equal(0, window.Form.fom);
+                Assert.Equal(0, window.Form.checkItemsShowOpen);
 
                 window.List.SetItemChecked(1, false);
                 using (var modal = new Modal(Modal.Press(DialogResult.OK)))
